@@ -189,6 +189,10 @@ errHandler:
         MyBase.New()
         Class_Initialize_Renamed()
     End Sub
+    Protected Overrides Sub Finalize()
+        Class_Terminate_Renamed()
+        MyBase.Finalize()
+    End Sub
 
     Private Sub Class_Terminate_Renamed()
         'unload file

@@ -64,4 +64,22 @@ Public Class clsMainTests
         Assert.ThrowsAny(Of Exception)(Function() Sounds.doAbout(True))
         Assert.False(Sounds.doShell(True))
     End Sub
+
+    <MethodImpl(MethodImplOptions.NoInlining)>
+    Private Shared Sub CreateAndLetGo()
+        Dim released As New clsMain()
+    End Sub
+
+    <Fact>
+    Public Sub ReleasePurgesAllFiles()
+        Environment.SetEnvironmentVariable("TMPDIR", Temp & "released/")
+        Directory.CreateDirectory(Temp & "released/")
+        ' On a thread of its own, which ends, so that no stale stack slot keeps the object alive.
+        Dim creator As New Threading.Thread(AddressOf CreateAndLetGo)
+        creator.Start()
+        creator.Join()
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        Assert.Empty(Directory.GetFiles(Temp & "released/"))
+    End Sub
 End Class
