@@ -1,5 +1,3 @@
-Imports prjExtRes
-
 ''' <summary>
 ''' The jobs of clsMain, as a game calls it. The tests share the process's TMPDIR and VB file
 ''' number 1, so they stay in one class, which xunit runs one test at a time; each test points
