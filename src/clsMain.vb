@@ -171,7 +171,7 @@ errHandler:
         End If
 errHandler:
     End Function
-    Private Sub Class_Initialize_Renamed()
+    Private Sub Class_Initialize()
         ' GetTempPath fills a MAX_PATH buffer of nulls and returns the length written. For
         ' example, "C:\Temp\" returns 8, and Left trims the buffer to that.
         initPath = New String(vbNullChar, MAX_PATH)
@@ -187,14 +187,14 @@ errHandler:
     End Sub
     Public Sub New()
         MyBase.New()
-        Class_Initialize_Renamed()
+        Class_Initialize()
     End Sub
     Protected Overrides Sub Finalize()
-        Class_Terminate_Renamed()
+        Class_Terminate()
         MyBase.Finalize()
     End Sub
 
-    Private Sub Class_Terminate_Renamed()
+    Private Sub Class_Terminate()
         'unload file
         On Error Resume Next
         sndPlaySound("", SND_ASYNC Or SND_FILENAME) 'stop playing
