@@ -22,7 +22,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
     ''' <summary>
     ''' Shared by all five loaders, so after construction it holds only the last clip loaded.
     ''' </summary>
-    Private wAddr As String
+    Private waveData As String
     Private initPath As String
     Private vbUnicode As Long
     Public Function doAbout(Optional ByRef LoadFile As Boolean = False, Optional ByRef fPurge As Boolean = False) As Boolean
@@ -35,9 +35,9 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
             ' A purge always returns False.
             Exit Function
         End If
-        'load file....the sound's data is copied to wAddr
+        'load file....the sound's data is copied to waveData
         If LoadFile = True Then
-            wAddr = StrConv(LoadResData(101, "WAVE"), vbUnicode)
+            waveData = StrConv(LoadResData(101, "WAVE"), vbUnicode)
             'create the file (overwrite) in the temp path
             'see if the file already exists
             If Dir$(initPath & "tmpAbout.wav", vbHidden) <> "" Then
@@ -48,7 +48,7 @@ Imports Microsoft.VisualBasic.Compatibility.VB6
             ' File number 1 is opened and closed within this step, so the five loaders can reuse
             ' it one after another.
             FileOpen(1, initPath & "tmpAbout.wav", OpenMode.Binary, OpenAccess.Write) 'create the file
-            FilePut(1, wAddr)
+            FilePut(1, waveData)
             FileClose(1)
             ' Hidden only after FileClose, so the file is complete before it is hidden.
             SetAttr(initPath & "tmpAbout.wav", vbHidden)
@@ -71,9 +71,9 @@ errHandler:
             Kill(initPath & "tmpShell.wav")
             Exit Function
         End If
-        'load file....the sound's data is copied to wAddr
+        'load file....the sound's data is copied to waveData
         If LoadFile = True Then
-            wAddr = StrConv(LoadResData(103, "WAVE"), vbUnicode)
+            waveData = StrConv(LoadResData(103, "WAVE"), vbUnicode)
             'create the file (overwrite) in the temp path
             'see if the file already exists
             If Dir$(initPath & "tmpShell.wav", vbHidden) <> "" Then
@@ -81,7 +81,7 @@ errHandler:
                 Kill(initPath & "tmpShell.wav")
             End If
             FileOpen(1, initPath & "tmpShell.wav", OpenMode.Binary, OpenAccess.Write) 'create the file
-            FilePut(1, wAddr)
+            FilePut(1, waveData)
             FileClose(1)
             SetAttr(initPath & "tmpShell.wav", vbHidden)
             Return True
@@ -98,11 +98,11 @@ errHandler:
             Kill(initPath & "tmpPBW.wav")
             Exit Function
         End If
-        'load file....the sound's data is copied to wAddr
+        'load file....the sound's data is copied to waveData
         If LoadFile = True Then
             ' Resource 102 belongs to PBW and 103 to Shell, so the IDs do not follow the method
             ' order.
-            wAddr = StrConv(LoadResData(102, "WAVE"), vbUnicode)
+            waveData = StrConv(LoadResData(102, "WAVE"), vbUnicode)
             'create the file (overwrite) in the temp path
             'see if the file already exists
             If Dir$(initPath & "tmpPBW.wav", vbHidden) <> "" Then
@@ -110,7 +110,7 @@ errHandler:
                 Kill(initPath & "tmpPBW.wav")
             End If
             FileOpen(1, initPath & "tmpPBW.wav", OpenMode.Binary, OpenAccess.Write) 'create the file
-            FilePut(1, wAddr)
+            FilePut(1, waveData)
             FileClose(1)
             SetAttr(initPath & "tmpPBW.wav", vbHidden)
             Return True
@@ -126,9 +126,9 @@ errHandler:
             Kill(initPath & "tmpTerm.wav")
             Exit Function
         End If
-        'load file....the sound's data is copied to wAddr
+        'load file....the sound's data is copied to waveData
         If LoadFile = True Then
-            wAddr = StrConv(LoadResData(104, "WAVE"), vbUnicode)
+            waveData = StrConv(LoadResData(104, "WAVE"), vbUnicode)
             'create the file (overwrite) in the temp path
             'see if the file already exists
             If Dir$(initPath & "tmpTerm.wav", vbHidden) <> "" Then
@@ -136,7 +136,7 @@ errHandler:
                 Kill(initPath & "tmpTerm.wav")
             End If
             FileOpen(1, initPath & "tmpTerm.wav", OpenMode.Binary, OpenAccess.Write) 'create the file
-            FilePut(1, wAddr)
+            FilePut(1, waveData)
             FileClose(1)
             SetAttr(initPath & "tmpTerm.wav", vbHidden)
             Return True
@@ -152,9 +152,9 @@ errHandler:
             Kill(initPath & "tmpSec.wav")
             Exit Function
         End If
-        'load file....the sound's data is copied to wAddr
+        'load file....the sound's data is copied to waveData
         If LoadFile = True Then
-            wAddr = StrConv(LoadResData(105, "WAVE"), vbUnicode)
+            waveData = StrConv(LoadResData(105, "WAVE"), vbUnicode)
             'create the file (overwrite) in the temp path
             'see if the file already exists
             If Dir$(initPath & "tmpSec.wav", vbHidden) <> "" Then
@@ -162,7 +162,7 @@ errHandler:
                 Kill(initPath & "tmpSec.wav")
             End If
             FileOpen(1, initPath & "tmpSec.wav", OpenMode.Binary, OpenAccess.Write) 'create the file
-            FilePut(1, wAddr)
+            FilePut(1, waveData)
             FileClose(1)
             SetAttr(initPath & "tmpSec.wav", vbHidden)
             Return True
