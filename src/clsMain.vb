@@ -175,9 +175,9 @@ errHandler:
         ' GetTempPath fills a MAX_PATH buffer of nulls and returns the length written. For
         ' example, "C:\Temp\" returns 8, and Left trims the buffer to that.
         initPath = New String(vbNullChar, MAX_PATH)
-        Dim Start As Integer : Start = GetTempPath(MAX_PATH, initPath)
+        Dim pathLength As Integer = GetTempPath(MAX_PATH, initPath)
         ' The temp path ends in a backslash, so file names are appended directly.
-        initPath = Left(initPath, Start)
+        initPath = Left(initPath, pathLength)
         ' All five files must exist before any play call finds them.
         doAbout(True, False)
         doShell(True, False)
